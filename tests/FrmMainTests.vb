@@ -153,4 +153,22 @@ Public Class FrmMainTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DeadHostCheckDropsLiveHostsAndDatesEachDomain()
+        WriteData(Site("/Biz", "開いた店", "http://localhost/"),
+                  Site("/Biz", "閉じた店", "http://www.heiten.com/shop/"),
+                  Site("/Biz", "閉じた会社の店", "http://www.heisha.co.jp/"),
+                  Site("/Biz", "閉じた網の店", "http://heimou.net/"),
+                  "whois" & vbTab & "heiten.com" & vbTab & "2027-01-10",
+                  "whois" & vbTab & "heisha.co.jp" & vbTab & "2025-04-01")
+        Using form As New frmMain
+            form.Show()
+            form.chkDeadOnly.Checked = True
+            Search(form, "店")
+            Assert.Equal({"閉じた店 20270331", "閉じた会社の店 20260620", "閉じた網の店 --------"},
+                         form.dgvXml.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("Title").Value & " " & r.Cells("Expire").Value))
+            Assert.Equal("ドメイン切日", form.dgvXml.Columns("Expire").HeaderText)
+        End Using
+    End Sub
+
 End Class

@@ -431,7 +431,7 @@ Public Class frmMain
         Me.stsStrip.Update()
 
         For Each trNodeCld In trNode.Nodes
-            If trNodeCld.Nodes.Count >= 0 Then
+            If trNodeCld.Nodes.Count = 0 Then
                 getTree(trNodeCld)
             End If
             Me.pgsBar.Value += 1

@@ -87,6 +87,23 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
+    Public Sub ExpandingAgainShowsEachSubcategoryOnce()
+        WriteData()
+        Using form As New frmMain
+            form.Show()
+            Dim biz As TreeNode = form.treCategory.Nodes(0).Nodes(0)
+            For round As Integer = 1 To 2
+                form.treCategory.Nodes(0).Collapse()
+                form.treCategory.Nodes(0).Expand()
+                biz.Collapse()
+                biz.Expand()
+            Next
+            Assert.Equal({"ショッピング", "企業"}, Titles(biz.Nodes))
+            Assert.Equal({"食品"}, Titles(biz.Nodes(0).Nodes))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ChosenCategoryLimitsTheSearchToItAndBelow()
         WriteData(Site("/Biz/Shop", "緑茶の店", "http://www.ryokucha.com/"),
                   Site("/Biz/Shop/Food", "茶葉問屋", "http://chaba.jp/"),

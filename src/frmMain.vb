@@ -487,6 +487,7 @@ Public Class frmMain
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
+            txtAppID.Text = If(Registry.GetValue("HKEY_CURRENT_USER\Software\Lingle\Yahoo_co_jp", "ID", Nothing), txtAppID.Text)
             RefreshTreeView()
         Catch ex As Exception
             Me.Close()

@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Net
 Imports System.Reflection
 Imports System.Text
+Imports Microsoft.Win32
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -186,6 +187,34 @@ Public Class FrmMainTests
                          form.dgvXml.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("Title").Value & " " & r.Cells("Expire").Value))
             Assert.Equal("ドメイン切日", form.dgvXml.Columns("Expire").HeaderText)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub RegisteredIdIsStoredTrimmedAndUsedAtTheNextStart()
+        WriteData()
+        Dim keyName As String = "HKEY_CURRENT_USER\Software\Lingle\Yahoo_co_jp"
+        Dim userId As Object = Registry.GetValue(keyName, "ID", Nothing)
+        Registry.CurrentUser.DeleteSubKeyTree("Software\Lingle", False)
+        Try
+            Using form As New frmMain
+                form.Show()
+                form.btnRegistID.Visible = True
+                form.txtAppID.Text = "  "
+                Assert.Empty(Answer(form.btnRegistID))
+                Assert.Null(Registry.GetValue(keyName, "ID", Nothing))
+                form.txtAppID.Text = " ABC "
+                Assert.Equal({"本当にIDを登録してもよろしいですか？", "IDを登録しました。"}, Answer(form.btnRegistID))
+                Assert.Equal("ABC", Registry.GetValue(keyName, "ID", Nothing))
+            End Using
+            Using form As New frmMain
+                form.Show()
+                Assert.Equal("ABC", form.txtAppID.Text)
+            End Using
+        Finally
+            ' The user's own ID, if any, is put back.
+            Registry.CurrentUser.DeleteSubKeyTree("Software\Lingle", False)
+            If userId IsNot Nothing Then Registry.SetValue(keyName, "ID", userId)
+        End Try
     End Sub
 
 End Class

@@ -38,9 +38,8 @@ Public Class FrmMainTests
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
-                For Each dialog As Form In Application.OpenForms.Cast(Of Form).ToList()
-                    If dialog.DialogResult <> DialogResult.None Then
-                    ElseIf dialog.GetType().Name = "MessageBoxForm" Then
+                For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.DialogResult = DialogResult.None).ToList()
+                    If dialog.GetType().Name = "MessageBoxForm" Then
                         shown.Add(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog))
                         dialog.DialogResult = DialogResult.Yes
                     ElseIf dialog.GetType().Name = "DialogForm" Then

@@ -354,40 +354,41 @@ Public Class frmMain
             End If
         End If
 
-        Dim tcpClnt As New Sockets.TcpClient
+        Using tcpClnt As New Sockets.TcpClient
 
-        tcpClnt.Connect(whoisUrl, 43)
-        If tcpClnt.Connected Then
-            ' Whois情報取得処理
-            Dim observer As String = domain & vbCrLf
-            Dim byteData As Byte() = Encoding.ASCII.GetBytes(observer.ToCharArray)
-            Dim verStr As String
-            Dim nwStream As Stream = tcpClnt.GetStream
-            ' ASCII encodes one byte per character, so the string length equals the byte count.
-            nwStream.Write(byteData, 0, observer.Length)
-            Dim sr As New StreamReader(tcpClnt.GetStream, Encoding.ASCII)
-            ' VB converts True to -1, so this loops until the end of the stream.
-            Do Until -1 = sr.EndOfStream
-                ' Lines are uppercased, which is why every label pattern is uppercase.
-                verStr = sr.ReadLine.ToUpper
-                If Regex.IsMatch(verStr, expireStr) Then
-                    matches = Regex.Matches(verStr, "[0-9]{2,4}\/[0-9]{2,2}\/[0-9]{2,4}|[0-9]{2,4}\-[0-9]{2,2}\-[0-9]{2,4}|[0-9]{2,4}\-[a-z,A-Z]{3,3}\-[0-9]{2,4}")
-                    For Each hit As Match In matches
-                        verStr = hit.ToString
-                        Exit For
-                    Next
-                    expireDate = DateTime.Parse(verStr)
-                    If plusYear <> 0 Then
-                        expireDate = expireDate.AddYears(plusYear)
+            tcpClnt.Connect(whoisUrl, 43)
+            If tcpClnt.Connected Then
+                ' Whois情報取得処理
+                Dim observer As String = domain & vbCrLf
+                Dim byteData As Byte() = Encoding.ASCII.GetBytes(observer.ToCharArray)
+                Dim verStr As String
+                Dim nwStream As Stream = tcpClnt.GetStream
+                ' ASCII encodes one byte per character, so the string length equals the byte count.
+                nwStream.Write(byteData, 0, observer.Length)
+                Dim sr As New StreamReader(tcpClnt.GetStream, Encoding.ASCII)
+                ' VB converts True to -1, so this loops until the end of the stream.
+                Do Until -1 = sr.EndOfStream
+                    ' Lines are uppercased, which is why every label pattern is uppercase.
+                    verStr = sr.ReadLine.ToUpper
+                    If Regex.IsMatch(verStr, expireStr) Then
+                        matches = Regex.Matches(verStr, "[0-9]{2,4}\/[0-9]{2,2}\/[0-9]{2,4}|[0-9]{2,4}\-[0-9]{2,2}\-[0-9]{2,4}|[0-9]{2,4}\-[a-z,A-Z]{3,3}\-[0-9]{2,4}")
+                        For Each hit As Match In matches
+                            verStr = hit.ToString
+                            Exit For
+                        Next
+                        expireDate = DateTime.Parse(verStr)
+                        If plusYear <> 0 Then
+                            expireDate = expireDate.AddYears(plusYear)
+                        End If
                     End If
-                End If
-            Loop
+                Loop
 
-            tcpClnt.Close()
+                tcpClnt.Close()
 
-            ' Every lookup blocks the calling thread for 3 seconds after the reply.
-            System.Threading.Thread.Sleep(3000)
-        End If
+                ' Every lookup blocks the calling thread for 3 seconds after the reply.
+                System.Threading.Thread.Sleep(3000)
+            End If
+        End Using
 
         Return expireDate
 
@@ -505,29 +506,30 @@ Public Class frmMain
         Try
             If sfdCsvFile.ShowDialog() = DialogResult.OK Then
 
-                Dim fs As IO.FileStream = sfdCsvFile.OpenFile()
+                Using fs As IO.FileStream = sfdCsvFile.OpenFile()
 
-                Dim writer As New IO.StreamWriter(fs, System.Text.Encoding.GetEncoding("Shift-JIS"))
-                Dim enc As System.Text.Encoding = writer.Encoding
+                    Dim writer As New IO.StreamWriter(fs, System.Text.Encoding.GetEncoding("Shift-JIS"))
+                    Dim enc As System.Text.Encoding = writer.Encoding
 
-                writer.WriteLine("""タイトル"",""説明"",""URL"",""ヤフカテ登録日""")
+                    writer.WriteLine("""タイトル"",""説明"",""URL"",""ヤフカテ登録日""")
 
-                Dim row As DataRow
-                ' With no search result yet, dsResult has no Item table; the loop throws and the
-                ' save-failed message is shown.
-                For Each row In dsResult.Tables("Item").Rows
-                    writer.Write(""""c)
-                    writer.Write(row("Title").ToString)
-                    writer.Write(""",""")
-                    writer.Write(row("Summary").ToString)
-                    writer.Write(""""c & ","c)
-                    writer.Write(row("Url").ToString)
-                    writer.Write(","c)
-                    writer.WriteLine(row("Created").ToString)
-                Next
+                    Dim row As DataRow
+                    ' With no search result yet, dsResult has no Item table; the loop throws and the
+                    ' save-failed message is shown.
+                    For Each row In dsResult.Tables("Item").Rows
+                        writer.Write(""""c)
+                        writer.Write(row("Title").ToString.Replace("""", """"""))
+                        writer.Write(""",""")
+                        writer.Write(row("Summary").ToString.Replace("""", """"""))
+                        writer.Write(""""c & ","c)
+                        writer.Write(row("Url").ToString)
+                        writer.Write(","c)
+                        writer.WriteLine(row("Created").ToString)
+                    Next
 
-                writer.Close()
-                fs.Close()
+                    writer.Close()
+                    fs.Close()
+                End Using
 
                 MsgBox("CSVファイルを保存しました。")
             End If

@@ -394,7 +394,7 @@ Public Class frmMain
 
     End Function
 
-    Private Sub TreeView1_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) _
+    Private Sub treCategory_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) _
     Handles treCategory.AfterSelect
 
         Dim trNode As TreeNode = e.Node
@@ -419,7 +419,7 @@ Public Class frmMain
         treCategory.TopNode.Expand()
     End Sub
 
-    Private Sub treeView1_AfterExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) _
+    Private Sub treCategory_AfterExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) _
     Handles treCategory.AfterExpand
 
         Dim trNode As TreeNode = e.Node

@@ -143,8 +143,6 @@ Public Class frmMain
     ''' </summary>
     Private Function searchYahoo(ByVal no As Integer, ByVal keyword As String) As Integer
 
-        Dim euc As Encoding = Encoding.GetEncoding("EUC-JP")
-        Dim sjis As Encoding = Encoding.Default
         Dim utf As Encoding = Encoding.UTF8
         Dim resStr As String = ""
 
@@ -191,7 +189,7 @@ Public Class frmMain
                 wkUrl = wkUrl.Split("/"c)(0)
                 Try
                     If chkDeadOnly.Checked Then
-                        Dim hostEntry As Net.IPHostEntry = Net.Dns.GetHostEntry(wkUrl)
+                        Net.Dns.GetHostEntry(wkUrl)
 
                         dsXml.Tables("SiteSearchResults").DataSet.Tables("Item").Rows(i).BeginEdit()
                         dsXml.Tables("SiteSearchResults").DataSet.Tables("Item").Rows(i).Delete()
@@ -304,7 +302,6 @@ Public Class frmMain
         Dim whoisUrl As String
         Dim expireDate As DateTime = DateTime.Parse("1999/01/01")
         Dim expireStr As String
-        Dim hitStr As String
         Dim matches As MatchCollection
         Dim plusYear As Integer = 0
 
@@ -316,11 +313,9 @@ Public Class frmMain
             ' For co.jp the last-update date is read and one year is added to it.
             If Regex.IsMatch(domain, ".co.jp$") Then
                 expireStr = "\[LAST UPDATE\](.*)"
-                hitStr = "[LAST UPDATE]"
                 plusYear = 1
             Else
                 expireStr = "\[EXPIRES ON\](.*)"
-                hitStr = "[EXPIRES ON]"
             End If
             domain &= "/e"
             whoisUrl = "whois.jprs.jp"
@@ -328,26 +323,21 @@ Public Class frmMain
             If Regex.IsMatch(domain, ".com$") Then
                 whoisUrl = "whois.internic.net"
                 expireStr = "EXPIRATION DATE:(.*)"
-                hitStr = "EXPIRATION DATE:"
             Else
                 If Regex.IsMatch(domain, ".net$") Then
                     whoisUrl = "whois.internic.net"
                     expireStr = "EXPIRATION DATE:(.*)"
-                    hitStr = "EXPIRATION DATE:"
                 Else
                     If Regex.IsMatch(domain, ".info$") Then
                         whoisUrl = "whois.afilias.net"
                         expireStr = "EXPIRATION DATE:(.*)"
-                        hitStr = "EXPIRATION DATE:"
                     Else
                         If Regex.IsMatch(domain, ".biz$") Then
                             whoisUrl = "whois.biz"
                             expireStr = "DOMAIN EXPIRATION DATE:(.*)"
-                            hitStr = "DOMAIN EXPIRATION DATE:"
                         Else
                             whoisUrl = "whois.internic.net"
                             expireStr = "EXPIRATION DATE:(.*)"
-                            hitStr = "EXPIRATION DATE:"
                         End If
                     End If
                 End If
@@ -444,8 +434,6 @@ Public Class frmMain
 
     Private Sub getTree(ByVal trNode As TreeNode)
 
-        Dim euc As Encoding = Encoding.GetEncoding("EUC-JP")
-        Dim sjis As Encoding = Encoding.Default
         Dim utf As Encoding = Encoding.UTF8
         Dim resStr As String = ""
 
@@ -509,7 +497,6 @@ Public Class frmMain
                 Using fs As IO.FileStream = sfdCsvFile.OpenFile()
 
                     Dim writer As New IO.StreamWriter(fs, System.Text.Encoding.GetEncoding("Shift-JIS"))
-                    Dim enc As System.Text.Encoding = writer.Encoding
 
                     writer.WriteLine("""タイトル"",""説明"",""URL"",""ヤフカテ登録日""")
 

@@ -174,16 +174,16 @@ Public Class frmMain
             settings.XmlResolver = Nothing
             dsXml.ReadXml(XmlReader.Create(sr, settings), XmlReadMode.Auto)
 
-            Dim total As Integer = dsXml.Tables("SiteSearchResults").Rows(0).Item(dsXml.Tables("SiteSearchResults").Columns("TotalCount"))
-            Dim Count As Integer = dsXml.Tables("SiteSearchResults").Rows(0).Item(dsXml.Tables("SiteSearchResults").Columns("Count"))
-            Dim start As Integer = dsXml.Tables("SiteSearchResults").Rows(0).Item(dsXml.Tables("SiteSearchResults").Columns("Start"))
+            Dim total As Integer = dsXml.Tables("SiteSearchResults").Rows(0)("TotalCount")
+            Dim count As Integer = dsXml.Tables("SiteSearchResults").Rows(0)("Count")
+            Dim start As Integer = dsXml.Tables("SiteSearchResults").Rows(0)("Start")
 
             i = 0
             ' With chkDeadOnly on, a row whose host resolves is deleted; a freshly read row is
             ' removed outright, so the next row slides into index i and i must not advance. Hosts
             ' that fail to resolve throw, are kept, and i advances.
-            While i < dsXml.Tables("SiteSearchResults").DataSet.Tables("Item").Rows.Count
-                Dim wkUrl As String = dsXml.Tables("SiteSearchResults").DataSet.Tables("Item").Rows(i)("Url")
+            While i < dsXml.Tables("Item").Rows.Count
+                Dim wkUrl As String = dsXml.Tables("Item").Rows(i)("Url")
                 wkUrl = wkUrl.Replace("http://", "")
                 wkUrl = wkUrl.Replace("https://", "")
                 wkUrl = wkUrl.Split("/"c)(0)
@@ -191,8 +191,8 @@ Public Class frmMain
                     If chkDeadOnly.Checked Then
                         Net.Dns.GetHostEntry(wkUrl)
 
-                        dsXml.Tables("SiteSearchResults").DataSet.Tables("Item").Rows(i).BeginEdit()
-                        dsXml.Tables("SiteSearchResults").DataSet.Tables("Item").Rows(i).Delete()
+                        dsXml.Tables("Item").Rows(i).BeginEdit()
+                        dsXml.Tables("Item").Rows(i).Delete()
 
                     Else
                         i += 1
@@ -202,8 +202,8 @@ Public Class frmMain
                 End Try
             End While
 
-            If dsXml.Tables("SiteSearchResults").DataSet.Tables("Item").Rows.Count > 0 Then
-                dsResult.Merge(dsXml.Tables("SiteSearchResults").DataSet.Tables("Item"))
+            If dsXml.Tables("Item").Rows.Count > 0 Then
+                dsResult.Merge(dsXml.Tables("Item"))
             End If
 
             If total < nudMaxSearch.Value Then
@@ -217,7 +217,7 @@ Public Class frmMain
             dsXml.Clear()
 
             ' Example: start 51 and count 50 give 100.
-            Return Count + start - 1
+            Return count + start - 1
 
         Catch ex As Exception
             ' Any failure discards every page gathered so far for this search, and returning the

@@ -154,7 +154,7 @@ Public Class frmMain
             url = "http://api.dir.yahoo.co.jp/Category/V1/directorySearch?appid=" & _
             txtAppID.Text & _
             "&query=" & _
-            HttpUtility.UrlEncode(utf.GetBytes(keyword.ToCharArray())) & _
+            HttpUtility.UrlEncode(utf.GetBytes(keyword)) & _
             "&type=2&results=50&start=" & no
 
             ' The root node's path "/" means the whole directory, so no path parameter is sent;
@@ -299,7 +299,7 @@ Public Class frmMain
     ''' </summary>
     Private Function whoisExpireDate(ByVal domain As String)
 
-        Dim whoisUrl As String
+        Dim whoisHost As String
         Dim expireDate As DateTime = DateTime.Parse("1999/01/01")
         Dim expireStr As String
         Dim matches As MatchCollection
@@ -318,25 +318,25 @@ Public Class frmMain
                 expireStr = "\[EXPIRES ON\](.*)"
             End If
             domain &= "/e"
-            whoisUrl = "whois.jprs.jp"
+            whoisHost = "whois.jprs.jp"
         Else
             If Regex.IsMatch(domain, ".com$") Then
-                whoisUrl = "whois.internic.net"
+                whoisHost = "whois.internic.net"
                 expireStr = "EXPIRATION DATE:(.*)"
             Else
                 If Regex.IsMatch(domain, ".net$") Then
-                    whoisUrl = "whois.internic.net"
+                    whoisHost = "whois.internic.net"
                     expireStr = "EXPIRATION DATE:(.*)"
                 Else
                     If Regex.IsMatch(domain, ".info$") Then
-                        whoisUrl = "whois.afilias.net"
+                        whoisHost = "whois.afilias.net"
                         expireStr = "EXPIRATION DATE:(.*)"
                     Else
                         If Regex.IsMatch(domain, ".biz$") Then
-                            whoisUrl = "whois.biz"
+                            whoisHost = "whois.biz"
                             expireStr = "DOMAIN EXPIRATION DATE:(.*)"
                         Else
-                            whoisUrl = "whois.internic.net"
+                            whoisHost = "whois.internic.net"
                             expireStr = "EXPIRATION DATE:(.*)"
                         End If
                     End If
@@ -346,27 +346,25 @@ Public Class frmMain
 
         Using tcpClnt As New Sockets.TcpClient
 
-            tcpClnt.Connect(whoisUrl, 43)
+            tcpClnt.Connect(whoisHost, 43)
             If tcpClnt.Connected Then
                 ' Whois情報取得処理
-                Dim observer As String = domain & vbCrLf
-                Dim byteData As Byte() = Encoding.ASCII.GetBytes(observer.ToCharArray)
-                Dim verStr As String
+                Dim query As String = domain & vbCrLf
+                Dim byteData As Byte() = Encoding.ASCII.GetBytes(query)
+                Dim lineStr As String
                 Dim nwStream As Stream = tcpClnt.GetStream
-                ' ASCII encodes one byte per character, so the string length equals the byte count.
-                nwStream.Write(byteData, 0, observer.Length)
+                nwStream.Write(byteData, 0, byteData.Length)
                 Dim sr As New StreamReader(tcpClnt.GetStream, Encoding.ASCII)
-                ' VB converts True to -1, so this loops until the end of the stream.
-                Do Until -1 = sr.EndOfStream
+                Do Until sr.EndOfStream
                     ' Lines are uppercased, which is why every label pattern is uppercase.
-                    verStr = sr.ReadLine.ToUpper
-                    If Regex.IsMatch(verStr, expireStr) Then
-                        matches = Regex.Matches(verStr, "[0-9]{2,4}\/[0-9]{2,2}\/[0-9]{2,4}|[0-9]{2,4}\-[0-9]{2,2}\-[0-9]{2,4}|[0-9]{2,4}\-[a-z,A-Z]{3,3}\-[0-9]{2,4}")
+                    lineStr = sr.ReadLine.ToUpper
+                    If Regex.IsMatch(lineStr, expireStr) Then
+                        matches = Regex.Matches(lineStr, "[0-9]{2,4}\/[0-9]{2,2}\/[0-9]{2,4}|[0-9]{2,4}\-[0-9]{2,2}\-[0-9]{2,4}|[0-9]{2,4}\-[a-z,A-Z]{3,3}\-[0-9]{2,4}")
                         For Each hit As Match In matches
-                            verStr = hit.ToString
+                            lineStr = hit.ToString
                             Exit For
                         Next
-                        expireDate = DateTime.Parse(verStr)
+                        expireDate = DateTime.Parse(lineStr)
                         If plusYear <> 0 Then
                             expireDate = expireDate.AddYears(plusYear)
                         End If
@@ -449,7 +447,7 @@ Public Class frmMain
             dsTree.Reset()
 
             url = "http://api.dir.yahoo.co.jp/Category/V1/Category?appid=" & _
-            txtAppID.Text & "" & "&path=" & trNodeCld.Name & "&type=1"
+            txtAppID.Text & "&path=" & trNodeCld.Name & "&type=1"
 
             Dim byteArray As Byte() = wc.DownloadData(url)
 

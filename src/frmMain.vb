@@ -439,15 +439,12 @@ Public Class frmMain
         Dim url As String
 
         Try
-            Dim trNodeCld As TreeNode
-
-            trNodeCld = trNode
             ' Each response has its own inferred schema, so the whole DataSet is reset rather than
             ' cleared.
             dsTree.Reset()
 
             url = "http://api.dir.yahoo.co.jp/Category/V1/Category?appid=" & _
-            txtAppID.Text & "&path=" & trNodeCld.Name & "&type=1"
+            txtAppID.Text & "&path=" & trNode.Name & "&type=1"
 
             Dim byteArray As Byte() = wc.DownloadData(url)
 
@@ -463,7 +460,7 @@ Public Class frmMain
                 Dim trNodeChd As TreeNode
                 trNodeChd = New TreeNode(row("Title").ToString)
                 trNodeChd.Name = row("Path").ToString
-                trNodeCld.Nodes.Add(trNodeChd)
+                trNode.Nodes.Add(trNodeChd)
             Next
 
         Catch
